@@ -223,7 +223,7 @@ Partial Class Form1
         Me.lnk_UresFileLetrahozasa.TabStop = True
         Me.lnk_UresFileLetrahozasa.Tag = "Create empty file"
         Me.lnk_UresFileLetrahozasa.Text = "Üres fájl létrehozása"
-        Me.lnk_UresFileLetrahozasa.TextAlign = System.Drawing.ContentAlignment.TopRight
+        Me.lnk_UresFileLetrahozasa.TextAlign = System.Drawing.ContentAlignment.TopLeft
         Me.lnk_UresFileLetrahozasa.Visible = False
         '
         'pnl_PT
@@ -347,7 +347,7 @@ Partial Class Form1
         Me.lnk_Talloz.TabStop = True
         Me.lnk_Talloz.Tag = "Browse"
         Me.lnk_Talloz.Text = "Tallóz"
-        Me.lnk_Talloz.TextAlign = System.Drawing.ContentAlignment.TopRight
+        Me.lnk_Talloz.TextAlign = System.Drawing.ContentAlignment.TopLeft
         '
         'lnk_ForrasFileKivalasztasa
         '
@@ -358,7 +358,7 @@ Partial Class Form1
         Me.lnk_ForrasFileKivalasztasa.TabStop = True
         Me.lnk_ForrasFileKivalasztasa.Tag = "Select"
         Me.lnk_ForrasFileKivalasztasa.Text = "Kiválaszt"
-        Me.lnk_ForrasFileKivalasztasa.TextAlign = System.Drawing.ContentAlignment.TopRight
+        Me.lnk_ForrasFileKivalasztasa.TextAlign = System.Drawing.ContentAlignment.TopLeft
         Me.lnk_ForrasFileKivalasztasa.Visible = False
         '
         'cmd_Megsem

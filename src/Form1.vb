@@ -625,7 +625,7 @@ L5:
             ' Whitespace-only content means demo mode. Any other content must decrypt to this
             ' machine's id.
             If Trim(UCase(cKeyFileTartlma)) = "" Then
-                HibaUz(Translate("A program bemutató módban fut, a forrás fájl első adatsora kerül csak feldolgozásra.") & vbCrLf & Translate("Az aktiváláshoz küldje el ezt a kódot a support@vendor.example címre:") & vbCrLf & pt_lic.GetPcId(), Err.GetException, False)
+                HibaUz(Translate("A program bemutató módban fut, a forrás fájl első adatsora kerül csak feldolgozásra.") & vbCrLf & Translate("Az aktiváláshoz küldje el ezt a kódot a activation@vendor.example címre:") & vbCrLf & pt_lic.GetPcId(), Err.GetException, False)
                 lFile_DemoMod = True
                 Me.Text = Me.Text & "- DEMO"
             Else
@@ -649,14 +649,6 @@ L5:
             aCommandLinesArgument(I) = My.Application.CommandLineArgs(I)
         Next
 
-        If pg_sql.Strim(aCommandLinesArgument(0), "") = "MOST" Then
-            lbl_DatumMezoNeve.Visible = True
-            cmb_DatumMezoNeve.Visible = True
-        Else
-            lbl_DatumMezoNeve.Visible = False
-            cmb_DatumMezoNeve.Visible = False
-        End If
-
         ' With a key file present and no arguments, the mode becomes FILE.
         If File.Exists(cKeyFileName) And My.Application.CommandLineArgs.Count = 0 Then
             ReDim aCommandLinesArgument(0)
@@ -667,6 +659,14 @@ L5:
         ' developer machine.
         If aCommandLinesArgument.Count < 1 Then
             ErvenytelenHivas()
+        End If
+
+        If pg_sql.Strim(aCommandLinesArgument(0), "") = "MOST" Then
+            lbl_DatumMezoNeve.Visible = True
+            cmb_DatumMezoNeve.Visible = True
+        Else
+            lbl_DatumMezoNeve.Visible = False
+            cmb_DatumMezoNeve.Visible = False
         End If
 
         ' The timestamp to the second keeps repeated runs from overwriting earlier exports.
@@ -819,7 +819,7 @@ L0:
                         If nAfaKulcs(J) = dtTetel.Rows(I)("ÁFA kulcs") Then
                             ' In FILE mode the net amount is recomputed from quantity × unit price
                             ' rather than read from the item's net column.
-                            Dim nTetelNetto As Double = dtTetel.Rows(I)("Mennyiség") * dtTetel.Rows(I)("Egységár")
+                            Dim nTetelNetto As Double = dtTetel.Rows(I)("Mennyiség") * dtTetel.Rows(I)("Tétel nettó egységár")
                             nNetto(J) += nTetelNetto
                             nAfa(J) += nTetelNetto * (dtTetel.Rows(I)("ÁFA kulcs") / 100)
                             nOsszesen(J) = nNetto(J) + nAfa(J)
@@ -879,7 +879,7 @@ L0:
 
                     If Not lVanIlyenOszlop Then
                         If aOszlopMap(I).File = "-" Then
-                            dtFile.Columns.Add(New DataColumn(Trim(aOszlopMap(I).PT), GetType(String)))
+                            dtFile.Columns.Add(New DataColumn(Trim(aOszlopMap(I).SourceHeader), GetType(String)))
                         Else
                             dtFile.Columns.Add(New DataColumn(Trim(aOszlopMap(I).File), GetType(String)))
                         End If
@@ -900,7 +900,7 @@ L0:
                 For x = 0 To dtFile.Columns.Count - 1
                     For I = 0 To UBound(aOszlopMap)
                         If aOszlopMap(I).File = dtFile.Columns(x).ColumnName Then
-                            dtFile.Columns(x).ColumnName = aOszlopMap(I).PT
+                            dtFile.Columns(x).ColumnName = aOszlopMap(I).SourceHeader
                             Exit For
                         End If
                     Next

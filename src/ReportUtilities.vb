@@ -54,6 +54,8 @@ Module ReportUtilities
         AddOszlopMap("Érvénytelenített számla pt_m_bizonylat_fej_id", "Inv. num. of cancelled inv", "CANCELLED_INVOICE", False)
         AddOszlopMap("Helyesbített számla sorszáma", "Inv.num. of corrected inv", "CORRECTED_INVOICE", False)
         AddOszlopMap("pt_x_eloleg_vagy_vegszamla_id", "Advance or final invoice", "INVOICE_TYPE", False)
+        AddOszlopMap("Fizetési határidő", "Payment due date", "PAYMENT_DUE_DATE", False)
+        AddOszlopMap("Fizetési mód", "Payment method", "PAYMENT_METHOD", False)
 
         AddOszlopMap("Számlakibocsátó adószám", "Seller HU VAT number", "HU_VATNO_MELNODEX_HUNGARY", True)
         AddOszlopMap("Számlakibocsátó adószám közösségi", "Seller EU VAT number", "VATNO_MELNODEX_HUNGARY", True)
@@ -73,7 +75,7 @@ Module ReportUtilities
         AddOszlopMap("Ügyfél adószám közösségi", "Customer EU VAT Number", "EUVATNO_CUSTOMER", True)
 
         AddOszlopMap("Tétel megnevezés elsődleges", "Product or service desciption", "PRODUCT_DESCRIPTION", True)
-        AddOszlopMap("VTSZ-SZJ", "Product or service HS code", "PRODUCT_OR_SERVICE_HS_CODE", False)
+        AddOszlopMap("Besorolási szám", "Product or service HS code", "PRODUCT_OR_SERVICE_HS_CODE", False)
 
         AddOszlopMap("Mennyiség", "Product quantity", "QUANTITY_PRODUCT", True)
         AddOszlopMap("Mértékegység elsődleges", "Unit", "UNIT", True)
