@@ -1,0 +1,3 @@
+Public Class frm_hibauz
+
+End Class
