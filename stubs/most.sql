@@ -39,7 +39,7 @@ CREATE TABLE pt_m_bizonylat_fej (
     "E-számla" boolean NOT NULL DEFAULT false,
     "Bankszámlaszám" text,
     "Ügyfél EDI kód" text,
-    "Kifizetetés dátuma" date,
+    "Kifizetetés dátuma" timestamp,
     "Sorszám" integer,
     pt_x_bizonylattipus_id integer,
     pt_t_bizonylat_tombok_eid integer,
