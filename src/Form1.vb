@@ -1140,7 +1140,7 @@ L0:
             txt_Adatbazis.Text = openFileDialog.FileName
             ' SaveSetting stores the value under the VB and VBA Program Settings registry key of
             ' the current user.
-            SaveSetting(Application.ProductName, lnk_ForrasFileKivalasztasa.Name, "InitialDirectory", Path.GetFullPath(openFileDialog.FileName))
+            SaveSetting(Application.ProductName, lnk_ForrasFileKivalasztasa.Name, "InitialDirectory", Path.GetDirectoryName(Path.GetFullPath(openFileDialog.FileName)))
         End If
     End Sub
 
