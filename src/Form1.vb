@@ -183,17 +183,17 @@ Public Class Form1
                 Else
                     xWrite("<kisadozo>false</kisadozo>")
                 End If
-                xWrite("<nev>" & xStr(pg_sql.Strim(dtFej.Rows(0)("Számlakibocsátó név"), "")) & "</nev>")
+                xWrite("<nev>" & xStr(pg_sql.Strim(dtFej.Rows(x)("Számlakibocsátó név"), "")) & "</nev>")
 
                 xWrite("<cim>")
                 ' Postcodes shorter than four characters get leading zeros, so 123 becomes 0123.
-                If pg_sql.Strim(dtFej.Rows(0)("Számlakibocsátó székhely irányítószám"), "").Length < 4 Then
-                    xWrite("<iranyitoszam>" & SRight("0000" & xStr(dtFej.Rows(0)("Számlakibocsátó székhely irányítószám")), 4) & "</iranyitoszam>")
+                If pg_sql.Strim(dtFej.Rows(x)("Számlakibocsátó székhely irányítószám"), "").Length < 4 Then
+                    xWrite("<iranyitoszam>" & SRight("0000" & xStr(dtFej.Rows(x)("Számlakibocsátó székhely irányítószám")), 4) & "</iranyitoszam>")
                 Else
-                    xWrite("<iranyitoszam>" & xStr(dtFej.Rows(0)("Számlakibocsátó székhely irányítószám")) & "</iranyitoszam>")
+                    xWrite("<iranyitoszam>" & xStr(dtFej.Rows(x)("Számlakibocsátó székhely irányítószám")) & "</iranyitoszam>")
                 End If
-                xIr("telepules", xStr(dtFej.Rows(0)("Számlakibocsátó székhely helység")))
-                xIr("kozterulet_neve", xStr(pg_sql.Strim(dtFej.Rows(0)("Számlakibocsátó székhely cím"), "")), True)
+                xIr("telepules", xStr(dtFej.Rows(x)("Számlakibocsátó székhely helység")))
+                xIr("kozterulet_neve", xStr(pg_sql.Strim(dtFej.Rows(x)("Számlakibocsátó székhely cím"), "")), True)
                 xWrite("</cim>")
 
                 ' The sole-trader flag is true exactly when a registration number exists. Only
@@ -202,7 +202,7 @@ Public Class Form1
                 If Not pg_sql.Strim(dtFej.Rows(x)("Számlakibocsátó EV nyilvántartási szám"), "") = "" Then
                     xWrite("<ev_nyilv_tart_szam>" & pg_sql.Strim(dtFej.Rows(x)("Számlakibocsátó EV nyilvántartási szám"), "") & "</ev_nyilv_tart_szam>")
                     Dim ccNev As String
-                    ccNev = pg_sql.Strim(dtFej.Rows(0)("Számlakibocsátó név"), "")
+                    ccNev = pg_sql.Strim(dtFej.Rows(x)("Számlakibocsátó név"), "")
                     xWrite("<ev_neve>" & xStr(ccNev) & "</ev_neve>")
                 End If
                 xWrite("</szamlakibocsato>")
@@ -374,12 +374,12 @@ Public Class Form1
                             xIr("onszamla", IIf(rsZaradek.Rows(0)("onszamla"), "true", "false"))
                             xIr("ford_ado", IIf(rsZaradek.Rows(0)("ford_ado"), "true", "false"))
                             xIr("adoment_hiv", IIf(rsZaradek.Rows(0)("adoment_hiv"), "true", "false"))
-                            xIr("kulonb_szer_szab", pg_sql.Strim(rsZaradek.Rows(0)("kulonb_szer_szab"), ""), True)
+                            xIr("kulonb_szer_szab", xStr(pg_sql.Strim(rsZaradek.Rows(0)("kulonb_szer_szab"), "")), True)
                             xIr("termekdij_szlas_atvallalas", xSzam(Sval(rsZaradek.Rows(0)("termekdij_szlas_atvallalas")), 2), True)
-                            If Not pg_sql.Strim(rsZaradek.Rows(0)("termekdij_szerzes_atvallalas_bekezdes_pontja"), "") = "" Or Not pg_sql.Strim(rsZaradek.Rows(0)("termekdij_szerzes_atvallalas_bekezdes_pontja"), "") = "" Then
+                            If Not pg_sql.Strim(rsZaradek.Rows(0)("termekdij_szerzes_atvallalas_bekezdes_pontja"), "") = "" Or Not pg_sql.Strim(rsZaradek.Rows(0)("termekdij_szerzes_atvallalas_bekezdes_alpontja"), "") = "" Then
                                 xWrite("<termekdij_szerzes_atvallalas>")
                                 xIr("bekezdes_pontja", pg_sql.Strim(rsZaradek.Rows(0)("termekdij_szerzes_atvallalas_bekezdes_pontja"), ""), True)
-                                xIr("bekezdes_alpontja", pg_sql.Strim(rsZaradek.Rows(0)("termekdij_szerzes_atvallalas_bekezdes_pontja"), ""), True)
+                                xIr("bekezdes_alpontja", pg_sql.Strim(rsZaradek.Rows(0)("termekdij_szerzes_atvallalas_bekezdes_alpontja"), ""), True)
                                 xWrite("</termekdij_szerzes_atvallalas>")
                             End If
                             If Not pg_sql.Strim(rsZaradek.Rows(0)("vissz_igenytetel_csk"), "") = "" Or Not pg_sql.Strim(rsZaradek.Rows(0)("vissz_igenytetel_kt"), "") = "" Then
@@ -393,19 +393,19 @@ Public Class Form1
                                 If Not pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_szla_kelte"), "") = "" Then
                                     xIr("szla_kelte", xDate(rsZaradek.Rows(0)("vissz_igeny_szla_kelte")), True)
                                 End If
-                                xIr("kotelezett_neve", pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_neve"), ""), True)
+                                xIr("kotelezett_neve", xStr(pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_neve"), "")), True)
                                 If Not pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_neve"), "") = "" Then
                                     xWrite("<kotelezett_cime>")
-                                    xIr("iranyitoszam", pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_iranyitoszam"), ""), True)
-                                    xIr("telepules", pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_telepules"), ""), True)
-                                    xIr("kerulet", pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_kerulet"), ""), True)
-                                    xIr("kozterulet_neve", pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_kozterulet_neve"), ""), True)
-                                    xIr("kozterulet_jellege", pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_kozterulet_jellege"), ""), True)
-                                    xIr("hazszam", pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_hazszam"), ""), True)
-                                    xIr("epulet", pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_epulet"), ""), True)
-                                    xIr("lepcsohaz", pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_lepcsohaz"), ""), True)
-                                    xIr("szint", pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_szint"), ""), True)
-                                    xIr("ajto", pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_ajto"), ""), True)
+                                    xIr("iranyitoszam", xStr(pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_iranyitoszam"), "")), True)
+                                    xIr("telepules", xStr(pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_telepules"), "")), True)
+                                    xIr("kerulet", xStr(pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_kerulet"), "")), True)
+                                    xIr("kozterulet_neve", xStr(pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_kozterulet_neve"), "")), True)
+                                    xIr("kozterulet_jellege", xStr(pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_kozterulet_jellege"), "")), True)
+                                    xIr("hazszam", xStr(pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_hazszam"), "")), True)
+                                    xIr("epulet", xStr(pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_epulet"), "")), True)
+                                    xIr("lepcsohaz", xStr(pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_lepcsohaz"), "")), True)
+                                    xIr("szint", xStr(pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_szint"), "")), True)
+                                    xIr("ajto", xStr(pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_cime_ajto"), "")), True)
                                     xWrite("</kotelezett_cime>")
                                 End If
                                 xIr("kotelezett_adoszama", AdoszamElfogadott(pg_sql.Strim(rsZaradek.Rows(0)("vissz_igeny_kotelezett_adoszama"), "")), True)
@@ -466,8 +466,8 @@ Public Class Form1
                             If Not IsDBNull(rsZaradek.Rows(0)("beszallokartya_jaratszam")) Then
                                 xWrite("<beszallokartya>")
                                 xIr("jaratszam", pg_sql.Strim(rsZaradek.Rows(0)("beszallokartya_jaratszam"), ""), True)
-                                xIr("kedv_neve", pg_sql.Strim(rsZaradek.Rows(0)("beszallokartya_kedv_neve"), ""), True)
-                                xIr("uticel", pg_sql.Strim(rsZaradek.Rows(0)("beszallokartya_uticel"), ""), True)
+                                xIr("kedv_neve", xStr(pg_sql.Strim(rsZaradek.Rows(0)("beszallokartya_kedv_neve"), "")), True)
+                                xIr("uticel", xStr(pg_sql.Strim(rsZaradek.Rows(0)("beszallokartya_uticel"), "")), True)
                                 xWrite("</beszallokartya>")
                             End If
                         End If

@@ -106,6 +106,7 @@ CREATE TABLE pt_m_bizonylat_fej_nav_zaradek (
     kulonb_szer_szab text,
     termekdij_szlas_atvallalas numeric,
     termekdij_szerzes_atvallalas_bekezdes_pontja text,
+    termekdij_szerzes_atvallalas_bekezdes_alpontja text,
     vissz_igenytetel_csk text,
     vissz_igenytetel_kt text,
     vissz_igenytetel_termdij_osszeg numeric,

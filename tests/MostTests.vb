@@ -68,8 +68,8 @@ Public Class MostTests
             Beszur(k, "pt_m_bizonylat_tetel_nav_parameterek", "pt_m_bizonylat_tetel_id", 12, "Tételtípus ID", 1, "dohany_ar", 1500D)
             Beszur(k, "pt_m_bizonylat_tetel_nav_parameterek", "pt_m_bizonylat_tetel_id", 11, "Tételtípus ID", 2, "vellenertek", 10D, "vkozteher", 20D, "vktg", 30D, "vkistag", 40D)
             Beszur(k, "pt_m_bizonylat_tetel_nav_parameterek", "pt_m_bizonylat_tetel_id", 13, "Tételtípus ID", 4, "legikozl_felsztomeg", 900D, "legikozl_legiker", True, "legikozl_forgba_datum", New Date(2020, 5, 6), "legikozl_repultora", 12D)
-            Beszur(k, "pt_m_bizonylat_fej_nav_zaradek", "pt_m_bizonylat_fej_id", 2, "penzforgelsz", True, "ford_ado", True, "kulonb_szer_szab", "X", "vissz_igenytetel_csk", "4819", "vissz_igenytetel_kt", "10",
-                "vissz_igeny_szla", "V1", "vissz_igeny_szla_kelte", New Date(2024, 2, 1), "vissz_igeny_kotelezett_neve", "Kötelezett Zrt", "vissz_igeny_kotelezett_cime_telepules", "Győr", "vissz_igeny_kotelezett_adoszama", "11111111-1-11",
+            Beszur(k, "pt_m_bizonylat_fej_nav_zaradek", "pt_m_bizonylat_fej_id", 2, "penzforgelsz", True, "ford_ado", True, "kulonb_szer_szab", "X", "termekdij_szerzes_atvallalas_bekezdes_pontja", "2", "termekdij_szerzes_atvallalas_bekezdes_alpontja", "b", "vissz_igenytetel_csk", "4819", "vissz_igenytetel_kt", "10",
+                "vissz_igeny_szla", "V1", "vissz_igeny_szla_kelte", New Date(2024, 2, 1), "vissz_igeny_kotelezett_neve", "Kötelezett & Társa Zrt", "vissz_igeny_kotelezett_cime_telepules", "Győr", "vissz_igeny_kotelezett_adoszama", "11111111-1-11",
                 "csomszer_forg_hoz_termek_dij", 12D, "vevo_nyilatkozat_iktatott_idoszak", "2024Q1", "neta", True, "betet_dij", 7D)
         End Using
         Return cDb
@@ -125,6 +125,8 @@ Public Class MostTests
         Assert.Equal("4819", Ertek(z, "vissz_igeny", "vissz_igenytetel", "csk"))
         Assert.Equal("2024-02-01", Ertek(z, "vissz_igeny", "szla_kelte"))
         Assert.Equal("Győr", Ertek(z, "vissz_igeny", "kotelezett_cime", "telepules"))
+        Assert.Equal("Kötelezett & Társa Zrt", Ertek(z, "vissz_igeny", "kotelezett_neve"))
+        Assert.Equal({"2", "b"}, {"bekezdes_pontja", "bekezdes_alpontja"}.Select(Function(c) Ertek(z, "termekdij_szerzes_atvallalas", c)))
         Assert.Equal("2024Q1", Ertek(z, "csomszer_forg_hoz", "vevo_nyilatkozat", "iktatott_idoszak"))
         Assert.Equal("true", Ertek(z, "neta"))
         Assert.Equal("7.00", Ertek(z, "betet_dij"))
