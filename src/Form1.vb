@@ -134,7 +134,7 @@ Public Class Form1
                     xWrite("<kezdo_szla_szam>" & xStr(dtFej.Rows(0)("Bizonylat sorszám")) & "</kezdo_szla_szam>")
                     xWrite("<zaro_szla_szam>" & xStr(dtFej.Rows(dtFej.Rows.Count - 1)("Bizonylat sorszám")) & "</zaro_szla_szam>")
                 End If
-            Else
+            ElseIf dtFej.Rows.Count > 0 Then
                 xWrite("<kezdo_ido>" & xDate(dtFej.Rows(0)("Kelt")) & "</kezdo_ido>")
                 xWrite("<zaro_ido>" & xDate(dtFej.Rows(dtFej.Rows.Count - 1)("Kelt")) & "</zaro_ido>")
                 xWrite("<kezdo_szla_szam>" & xStr(RSpace(dtFej.Rows(0)("Bizonylat sorszám"))) & "</kezdo_szla_szam>")
@@ -493,7 +493,7 @@ Public Class Form1
 
                 xWrite("<nem_kotelezo>")
                 xIr("fiz_hatarido", xDate(dtFej.Rows(x)("Fizetési határidő")))
-                xIr("fiz_mod", pg_sql.Strim(dtFej.Rows(x)("Fizetési mód"), ""))
+                xIr("fiz_mod", xStr(pg_sql.Strim(dtFej.Rows(x)("Fizetési mód"), "")))
                 xIr("penznem", dtFej.Rows(x)("Pénznem"))
                 If aCommandLinesArgument(0) = "MOST" Then
                     Dim cSzamlaForma As String
@@ -791,10 +791,7 @@ L0:
         Select Case aCommandLinesArgument(0)
             Case "FILE"
                 ' Slots 0 to 10 hold up to eleven distinct VAT rates, and -1 marks a free slot.
-                ' The amounts are Integer, so every addition is rounded to a whole number. For
-                ' example, 3 × 10 at 27% adds 30 net and 8.1 VAT, which is stored as 8, giving a
-                ' total of 38.
-                Dim nAfaKulcs(10), nNetto(10), nAfa(10), nOsszesen(10) As Integer
+                Dim nAfaKulcs(10) As Integer, nNetto(10), nAfa(10), nOsszesen(10) As Double
                 Dim I As Integer
                 For I = 0 To UBound(nAfaKulcs)
                     nAfaKulcs(I) = (-1)
@@ -914,9 +911,9 @@ L0:
 
                 ' Only a change of number from the previous row starts a new header, so all rows
                 ' of one invoice must be adjacent. A,A,B gives two headers, but A,B,A gives three.
-                ' In demo mode the loop stops at index 1, so only the first two file rows are
+                ' In demo mode the loop stops at index 1, so at most the first two file rows are
                 ' looked at.
-                For I = 0 To IIf(lFile_DemoMod, 1, dtFile.Rows.Count - 1)
+                For I = 0 To IIf(lFile_DemoMod, Math.Min(1, dtFile.Rows.Count - 1), dtFile.Rows.Count - 1)
                     If Not dtFile.Rows(I)("Bizonylat sorszám") = cUtolsoHianyzoOszlopok Then
                         cUtolsoHianyzoOszlopok = dtFile.Rows(I)("Bizonylat sorszám")
                         dtFej.ImportRow(dtFile.Rows(I))

@@ -211,7 +211,7 @@ Module ReportUtilities
                     Dim aSor() As String = reader.ReadLine().Split(cSeparator)
 
                     For i As Integer = 0 To UBound(aSor)
-                        If StrCount(aSor(i), "/") = 2 And aSor(i).Length <= 10 Then
+                        If StrCount(aSor(i), "/") = 2 And aSor(i).Length <= 10 And Date.TryParseExact(aSor(i), "d/M/yyyy", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, Nothing) Then
                             'így kell alakítani a dátumot
                             Dim nPosFirst As Integer = InStr(aSor(i), "/")
                             Dim nPosLast As Integer = InStrRev(aSor(i), "/")

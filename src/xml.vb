@@ -7,12 +7,12 @@ Module xml
             Return Format(dte, "yyyy-MM-dd")
         ElseIf d.GetType.Name = "String" Then
             Dim s As String = CStr(d)
+            ' All separators become dots, so the checks below only have to look for a dot.
+            s = Replace(s, "/", ".")
+            s = Replace(s, "-", ".")
+            s = Replace(s, "\", ".")
             If s.Length = 10 Or s.Length = 11 Then
 
-                ' All separators become dots, so the checks below only have to look for a dot.
-                s = Replace(s, "/", ".")
-                s = Replace(s, "-", ".")
-                s = Replace(s, "\", ".")
                 ' A dot at position 5 means year first (yyyy.MM.dd); otherwise the text is read as
                 ' MM.dd.yyyy.
                 If Mid(s, 5, 1) = "." Then 'éééé.hh.nn
@@ -53,10 +53,10 @@ Module xml
         Dim cFormat As String
         Dim nUj As Double
         If nTizedesekSzama = 0 Then
-            cFormat = "#"
+            cFormat = "0"
         Else
             ' The mask holds at most 11 zeros.
-            cFormat = "#." & Mid("00000000000", 1, nTizedesekSzama)
+            cFormat = "0." & Mid("00000000000", 1, nTizedesekSzama)
         End If
         nUj = Math.Round(nSzam, nTizedesekSzama)
         ' Format uses the current culture's decimal separator; the export needs a dot. Example:

@@ -53,7 +53,7 @@ Public Class FileTests
         Assert.Equal("átutalás", sz.Element(ns + "nem_kotelezo").Element(ns + "fiz_mod").Value)
         Dim aAfa = sz.Element(ns + "osszesites").Elements(ns + "afarovat").ToList()
         Assert.Equal({"27.00", "5.00"}, aAfa.Select(Function(a) a.Element(ns + "adokulcs").Value))
-        Assert.Equal("143.00", sz.Element(ns + "osszesites").Element(ns + "vegosszeg").Element(ns + "bruttoarossz").Value)
+        Assert.Equal("143.10", sz.Element(ns + "osszesites").Element(ns + "vegosszeg").Element(ns + "bruttoarossz").Value)
     End Sub
 
     <Fact>
@@ -95,20 +95,27 @@ Public Class FileTests
         f.GetSzamlaTetel(0)
         f.GetAfa(0)
         Dim dtAfa As DataTable = Mezo(f, "dtAfa").GetValue(f)
-        ' 27%: 30 + 100 net; the VAT is kept whole at each step, 8.1 becomes 8, then 8 + 27.
-        Assert.Equal({27, 130, 35, 165}, dtAfa.Rows(0).ItemArray.Select(Function(o) CDbl(o)))
+        ' 27%: 30 + 100 net, 8.1 + 27 VAT.
+        Assert.Equal({27, 130, 35.1, 165.1}, dtAfa.Rows(0).ItemArray.Select(Function(o) Math.Round(CDbl(o), 2)))
         Assert.Equal({5, 100, 5, 105}, dtAfa.Rows(1).ItemArray.Select(Function(o) CDbl(o)))
+
+        ' Demo mode with a single data row.
+        f = New Form1
+        f.txt_Adatbazis.Text = Forras(cMappa, False, False, {"A", "a1", "", "3", "10", "27"})
+        lFile_DemoMod = True
+        f.GetSzamlaFej()
+        Assert.Equal(1, CType(Mezo(f, "dtFej").GetValue(f), DataTable).Rows.Count)
     End Sub
 
     <Fact>
     Public Sub File2Datatable_datumot_ir_at_es_felismeri_az_aliasokat()
         Dim cFajl As String = Path.Combine(UjMappa(), "d.txt")
-        File.WriteAllText(cFajl, "Date*" & vbTab & "VATNO_MELNODEX_HUNGARY" & vbTab & "Note" & vbCrLf & "5/6/2023" & vbTab & "x" & vbTab & "12/31/2023 10:00" & vbCrLf)
+        File.WriteAllText(cFajl, "Date*" & vbTab & "VATNO_MELNODEX_HUNGARY" & vbTab & "Note" & vbTab & "Code" & vbCrLf & "5/6/2023" & vbTab & "x" & vbTab & "12/31/2023 10:00" & vbTab & "A/B/C" & vbCrLf)
         lMelnodex = False
         Dim dt As DataTable = File2Datatable(cFajl, vbTab)
         Assert.Equal("Date", dt.Columns(0).ColumnName)
         Assert.Equal("2023.06.05", dt.Rows(0)(0))
-        Assert.Equal("12/31/2023 10:00", dt.Rows(0)(2))
+        Assert.Equal({"12/31/2023 10:00", "A/B/C"}, {dt.Rows(0)(2), dt.Rows(0)(3)})
         Assert.True(lMelnodex)
         lMelnodex = False
     End Sub
@@ -119,6 +126,7 @@ Public Class FileTests
         Assert.Equal("2024-01-31", xDate("2024.01.31"))
         Assert.Equal("2024-01-31", xDate("01/31/2024"))
         Assert.Equal("2024-01-31", xDate("2024.01.31 10:00:00"))
+        Assert.Equal("2024-01-31", xDate("2024-01-31 10:00:00"))
         Assert.Equal("", xDate(DBNull.Value))
         Assert.Equal("&lt;a href=&quot;x&quot;&gt;Kis &amp; Nagy&apos;s&lt;/a&gt;", xStr("<a href=""x"">Kis & Nagy's</a>"))
         Dim oKultura As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
@@ -126,6 +134,7 @@ Public Class FileTests
         Try
             Assert.Equal("1234.57", xSzam(1234.567, 2))
             Assert.Equal("1235", xSzam(1234.567, 0))
+            Assert.Equal("0", xSzam(0, 0))
             Assert.Equal(1234.5, Sval("1 234,5 Ft"))
         Finally
             Thread.CurrentThread.CurrentCulture = oKultura
