@@ -876,7 +876,7 @@ L0:
 
                     If Not lVanIlyenOszlop Then
                         If aOszlopMap(I).File = "-" Then
-                            dtFile.Columns.Add(New DataColumn(Trim(aOszlopMap(I).SourceHeader), GetType(String)))
+                            dtFile.Columns.Add(New DataColumn(Trim(aOszlopMap(I).PT), GetType(String)))
                         Else
                             dtFile.Columns.Add(New DataColumn(Trim(aOszlopMap(I).File), GetType(String)))
                         End If
@@ -897,7 +897,7 @@ L0:
                 For x = 0 To dtFile.Columns.Count - 1
                     For I = 0 To UBound(aOszlopMap)
                         If aOszlopMap(I).File = dtFile.Columns(x).ColumnName Then
-                            dtFile.Columns(x).ColumnName = aOszlopMap(I).SourceHeader
+                            dtFile.Columns(x).ColumnName = aOszlopMap(I).PT
                             Exit For
                         End If
                     Next

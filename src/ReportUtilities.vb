@@ -230,7 +230,7 @@ L0:
     End Function
 
     Public Structure OszlopMap
-        Dim SourceHeader As String
+        Dim PT As String
         Dim File As String
         Dim FileAlias1 As String
         Dim lKotelezo As Boolean
@@ -246,7 +246,7 @@ L0:
             ReDim Preserve aOszlopMap(UBound(aOszlopMap) + 1)
         End If
 
-        aOszlopMap(UBound(aOszlopMap)).SourceHeader = cPt
+        aOszlopMap(UBound(aOszlopMap)).PT = cPt
         aOszlopMap(UBound(aOszlopMap)).File = cFile
         aOszlopMap(UBound(aOszlopMap)).FileAlias1 = cFileAlias1
         aOszlopMap(UBound(aOszlopMap)).lKotelezo = lKotelezo
