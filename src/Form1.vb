@@ -44,7 +44,7 @@ Public Class Form1
         ' x and y are declared before the export so the error handler can still read the current
         ' header and item indexes.
         Dim x, y As Integer
-        Dim nOsszesAfaSzumRata As Single = 0
+        Dim nBetetDijOsszeg As Single = 0
         x = 0
         y = 0
         ErrorProvider1.Clear()
@@ -152,7 +152,7 @@ Public Class Form1
 
             For x = 0 To dtFej.Rows.Count - 1
                 ' Reset per invoice so the BETÉTDÍJ sum does not carry over.
-                nOsszesAfaSzumRata = 0
+                nBetetDijOsszeg = 0
                 ToolStripProgressBar1.Value = x
                 ' DoEvents runs every 100 invoices to keep the window repainting without slowing
                 ' every iteration.
@@ -201,9 +201,7 @@ Public Class Form1
                 xWrite("<egyeni_vallalkozo>" & IIf(pg_sql.Strim(dtFej.Rows(x)("Számlakibocsátó EV nyilvántartási szám"), "") = "", "false", "true") & "</egyeni_vallalkozo>")
                 If Not pg_sql.Strim(dtFej.Rows(x)("Számlakibocsátó EV nyilvántartási szám"), "") = "" Then
                     xWrite("<ev_nyilv_tart_szam>" & pg_sql.Strim(dtFej.Rows(x)("Számlakibocsátó EV nyilvántartási szám"), "") & "</ev_nyilv_tart_szam>")
-                    Dim ccNev As String
-                    ccNev = pg_sql.Strim(dtFej.Rows(x)("Számlakibocsátó név"), "")
-                    xWrite("<ev_neve>" & xStr(ccNev) & "</ev_neve>")
+                    xWrite("<ev_neve>" & xStr(pg_sql.Strim(dtFej.Rows(x)("Számlakibocsátó név"), "")) & "</ev_neve>")
                 End If
                 xWrite("</szamlakibocsato>")
 
@@ -239,7 +237,7 @@ Public Class Form1
                     ' sum is written as betet_dij only in FILE mode, and only when it is above
                     ' zero.
                     If UCase(pg_sql.Strim(dtTetel.Rows(y)("Tétel megnevezés elsődleges"), "")) = "BETÉTDÍJ" Then
-                        nOsszesAfaSzumRata += Sval(dtTetel.Rows(y)("Tétel nettó érték"))
+                        nBetetDijOsszeg += Sval(dtTetel.Rows(y)("Tétel nettó érték"))
                     End If
 
                     ' The advance or final-invoice id is repeated inside every item of the
@@ -280,62 +278,62 @@ Public Class Form1
                     nAfaOssz += dtTetel.Rows(y)("Tétel ÁFA érték")
                     nBruttoOssz += dtTetel.Rows(y)("Tétel bruttó érték")
 
-                    Dim T As DataTable
+                    Dim rsParameterek As DataTable
                     Dim nTipus
                     ' Only MOST has per-item NAV parameters. Tételtípus ID 1 to 6 selects the
                     ' extra block to write, and any other value writes none.
                     If aCommandLinesArgument(0) = "MOST" Then
-                        T = pg_sql.Sql2DataTable("SELECT * FROM pt_m_bizonylat_tetel_nav_parameterek WHERE [pt_m_bizonylat_tetel_id]=" & dtTetel.Rows(y)("id") & " " & "LIMIT 1", False)
-                        If T.Rows.Count = 1 Then
-                            nTipus = T.Rows(0)("Tételtípus ID")
+                        rsParameterek = pg_sql.Sql2DataTable("SELECT * FROM pt_m_bizonylat_tetel_nav_parameterek WHERE [pt_m_bizonylat_tetel_id]=" & dtTetel.Rows(y)("id") & " " & "LIMIT 1", False)
+                        If rsParameterek.Rows.Count = 1 Then
+                            nTipus = rsParameterek.Rows(0)("Tételtípus ID")
                             If nTipus = 1 Then
-                                xIr("dohany_ar", xSzam(T.Rows(0)("dohany_ar"), 2))
+                                xIr("dohany_ar", xSzam(rsParameterek.Rows(0)("dohany_ar"), 2))
                             ElseIf nTipus = 2 Then 'villany-gáz
-                                xIr("vellenertek", xSzam(T.Rows(0)("vellenertek"), 2))
-                                xIr("vkozteher", xSzam(T.Rows(0)("vkozteher"), 2))
-                                xIr("vktg", xSzam(T.Rows(0)("vktg"), 2))
-                                xIr("vkistag", xSzam(T.Rows(0)("vkistag"), 2))
+                                xIr("vellenertek", xSzam(rsParameterek.Rows(0)("vellenertek"), 2))
+                                xIr("vkozteher", xSzam(rsParameterek.Rows(0)("vkozteher"), 2))
+                                xIr("vktg", xSzam(rsParameterek.Rows(0)("vktg"), 2))
+                                xIr("vkistag", xSzam(rsParameterek.Rows(0)("vkistag"), 2))
                             ElseIf nTipus = 3 Then
                                 xWrite("<kozl_eszk_inf>")
                                 xWrite("<foldikozl>")
-                                xIr("hengerur", xSzam(T.Rows(0)("foldikozl_hengerur"), 2))
-                                xIr("teljesitmeny", xSzam(T.Rows(0)("foldikozl_teljesitmeny"), 2))
-                                xIr("forgba_datum", xDate(T.Rows(0)("foldikozl_forgba_datum")))
-                                xIr("futottkm", xSzam(T.Rows(0)("foldikozl_futottkm"), 2))
+                                xIr("hengerur", xSzam(rsParameterek.Rows(0)("foldikozl_hengerur"), 2))
+                                xIr("teljesitmeny", xSzam(rsParameterek.Rows(0)("foldikozl_teljesitmeny"), 2))
+                                xIr("forgba_datum", xDate(rsParameterek.Rows(0)("foldikozl_forgba_datum")))
+                                xIr("futottkm", xSzam(rsParameterek.Rows(0)("foldikozl_futottkm"), 2))
                                 xWrite("</foldikozl>")
                                 xWrite("</kozl_eszk_inf>")
 
                             ElseIf nTipus = 4 Then
                                 xWrite("<kozl_eszk_inf>")
                                 xWrite("<legikozl>")
-                                xIr("felsztomeg", xSzam(T.Rows(0)("legikozl_felsztomeg"), 2))
-                                xIr("legiker", IIf(T.Rows(0)("legikozl_legiker"), "true", "false"))
-                                xIr("forgba_datum", xDate(T.Rows(0)("legikozl_forgba_datum")))
-                                xIr("repultora", xSzam(T.Rows(0)("legikozl_repultora"), 2))
+                                xIr("felsztomeg", xSzam(rsParameterek.Rows(0)("legikozl_felsztomeg"), 2))
+                                xIr("legiker", IIf(rsParameterek.Rows(0)("legikozl_legiker"), "true", "false"))
+                                xIr("forgba_datum", xDate(rsParameterek.Rows(0)("legikozl_forgba_datum")))
+                                xIr("repultora", xSzam(rsParameterek.Rows(0)("legikozl_repultora"), 2))
                                 xWrite("</legikozl>")
                                 xWrite("</kozl_eszk_inf>")
 
                             ElseIf nTipus = 5 Then
                                 xWrite("<kozl_eszk_inf>")
                                 xWrite("<vizikozl>")
-                                xIr("hajo_hossz", xSzam(T.Rows(0)("vizikozl_hajo_hossz"), 2))
-                                xIr("vizitev", xStr(T.Rows(0)("vizikozl_vizitev")))
-                                xIr("forgba_datum", xDate(T.Rows(0)("vizikozl_forgba_datum")))
-                                xIr("hajozott_ora", xSzam(T.Rows(0)("vizikozl_hajozott_ora"), 2))
+                                xIr("hajo_hossz", xSzam(rsParameterek.Rows(0)("vizikozl_hajo_hossz"), 2))
+                                xIr("vizitev", xStr(rsParameterek.Rows(0)("vizikozl_vizitev")))
+                                xIr("forgba_datum", xDate(rsParameterek.Rows(0)("vizikozl_forgba_datum")))
+                                xIr("hajozott_ora", xSzam(rsParameterek.Rows(0)("vizikozl_hajozott_ora"), 2))
                                 xWrite("</vizikozl>")
                                 xWrite("</kozl_eszk_inf>")
 
                             ElseIf nTipus = 6 Then
                                 xWrite("<asvanyolaj>")
-                                xIr("homerseklet", xSzam(T.Rows(0)("asvanyolaj_homerseklet"), 2))
-                                xIr("tomeg", xSzam(T.Rows(0)("asvanyolaj_tomeg"), 2))
-                                xIr("tomeg_mert", xStr(T.Rows(0)("asvanyolaj_tomeg_mert")))
-                                xIr("suruseg", xSzam(T.Rows(0)("asvanyolaj_suruseg"), 2))
-                                xIr("suruseg_mert", xStr(T.Rows(0)("asvanyolaj_suruseg_mert")))
-                                xIr("terfogat", xSzam(T.Rows(0)("asvanyolaj_terfogat"), 2))
-                                xIr("terfogat_mert", xStr(T.Rows(0)("asvanyolaj_terfogat_mert")))
-                                xIr("minoseg", xStr(T.Rows(0)("asvanyolaj_minoseg")))
-                                xIr("tanusitas", xStr(T.Rows(0)("asvanyolaj_tanusitas")))
+                                xIr("homerseklet", xSzam(rsParameterek.Rows(0)("asvanyolaj_homerseklet"), 2))
+                                xIr("tomeg", xSzam(rsParameterek.Rows(0)("asvanyolaj_tomeg"), 2))
+                                xIr("tomeg_mert", xStr(rsParameterek.Rows(0)("asvanyolaj_tomeg_mert")))
+                                xIr("suruseg", xSzam(rsParameterek.Rows(0)("asvanyolaj_suruseg"), 2))
+                                xIr("suruseg_mert", xStr(rsParameterek.Rows(0)("asvanyolaj_suruseg_mert")))
+                                xIr("terfogat", xSzam(rsParameterek.Rows(0)("asvanyolaj_terfogat"), 2))
+                                xIr("terfogat_mert", xStr(rsParameterek.Rows(0)("asvanyolaj_terfogat_mert")))
+                                xIr("minoseg", xStr(rsParameterek.Rows(0)("asvanyolaj_minoseg")))
+                                xIr("tanusitas", xStr(rsParameterek.Rows(0)("asvanyolaj_tanusitas")))
                                 xWrite("</asvanyolaj>")
                             End If
                         End If
@@ -477,8 +475,8 @@ Public Class Form1
                         xIr("ford_ado", IIf(dtFej.Rows(x)("NAV_ford_ado"), "true", "false"))
                         xIr("adoment_hiv", IIf(dtFej.Rows(x)("NAV_adoment_hiv"), "true", "false"))
                     Case "FILE"
-                        If nOsszesAfaSzumRata > 0 Then
-                            xIr("betet_dij", xSzam(nOsszesAfaSzumRata, 2))
+                        If nBetetDijOsszeg > 0 Then
+                            xIr("betet_dij", xSzam(nBetetDijOsszeg, 2))
                         End If
                         ' Any non-empty value adds the clause with a product fee of 0, and the
                         ' flag comes from BVal.
@@ -687,8 +685,7 @@ L5:
                 ' per-user VirtualStore copy. If that copy exists, it is used instead. Mid(..., 4)
                 ' drops the drive part C:\.
                 If UCase(Mid(txt_Adatbazis.Text, 1, 16)) = UCase("C:\Program Files") Then
-                    Dim cEredetiPath As String = ""
-                    cEredetiPath = cEredetiPath & Environ("LOCALAPPDATA") & "\VirtualStore\" & Mid(Path.GetFullPath(txt_Adatbazis.Text), 4)
+                    Dim cEredetiPath As String = Environ("LOCALAPPDATA") & "\VirtualStore\" & Mid(Path.GetFullPath(txt_Adatbazis.Text), 4)
                     If File.Exists(cEredetiPath) Then
                         txt_Adatbazis.Text = cEredetiPath
                     End If
@@ -907,15 +904,15 @@ L0:
                 For I = 0 To dtFile.Columns.Count - 1
                     dtFej.Columns.Add(dtFile.Columns(I).ColumnName, GetType(String))
                 Next
-                Dim cUtolsoHianyzoOszlopok As String = ""
+                Dim cUtolsoSorszam As String = ""
 
                 ' Only a change of number from the previous row starts a new header, so all rows
                 ' of one invoice must be adjacent. A,A,B gives two headers, but A,B,A gives three.
                 ' In demo mode the loop stops at index 1, so at most the first two file rows are
                 ' looked at.
                 For I = 0 To IIf(lFile_DemoMod, Math.Min(1, dtFile.Rows.Count - 1), dtFile.Rows.Count - 1)
-                    If Not dtFile.Rows(I)("Bizonylat sorszám") = cUtolsoHianyzoOszlopok Then
-                        cUtolsoHianyzoOszlopok = dtFile.Rows(I)("Bizonylat sorszám")
+                    If Not dtFile.Rows(I)("Bizonylat sorszám") = cUtolsoSorszam Then
+                        cUtolsoSorszam = dtFile.Rows(I)("Bizonylat sorszám")
                         dtFej.ImportRow(dtFile.Rows(I))
 
                     End If
@@ -1005,7 +1002,7 @@ L0:
     Public Sub GetSzamlaTetel(nFej As Integer)
         Dim cOszlopok As String = ""
         Dim SQL As String = ""
-        Static nUtololsoIndex As Object = 0
+        Static nUtolsoIndex As Integer = 0
         Dim I As Integer
 
         Select Case aCommandLinesArgument(0)
@@ -1016,7 +1013,7 @@ L0:
                     dtTetel.Columns.Add(dtFile.Columns(I).ColumnName, GetType(String))
                 Next
                 lVolt = False
-                For I = nUtololsoIndex To dtFile.Rows.Count - 1
+                For I = nUtolsoIndex To dtFile.Rows.Count - 1
                     If dtFile.Rows(I)("Bizonylat sorszám") = dtFej.Rows(nFej)("Bizonylat sorszám") Then
                         dtTetel.ImportRow(dtFile.Rows(I))
                         lVolt = True
@@ -1026,7 +1023,7 @@ L0:
                             ' there. That row belongs to the previous invoice and is passed over
                             ' because lVolt is still False. For rows A,A,B,B,C the stored index
                             ' becomes 1, then 3.
-                            nUtololsoIndex = I - 1
+                            nUtolsoIndex = I - 1
                             Exit For
                         End If
                     End If
@@ -1145,7 +1142,7 @@ L0:
         ErrorProvider1.Clear()
     End Sub
 
-    Private Sub lbl_UresFileLetrahozasa_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnk_UresFileLetrahozasa.LinkClicked
+    Private Sub lnk_UresFileLetrahozasa_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnk_UresFileLetrahozasa.LinkClicked
         Dim fd As New SaveFileDialog
         Dim i As Integer
         If fd.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -1182,11 +1179,10 @@ L0:
     ''' Hungarian text.
     ''' </summary>
     Public Sub Formfordit()
-        Dim cFirstControl As New List(Of Control)
+        Dim aVezerlok As New List(Of Control)
         Dim x As Integer
         If IsNothing(aHun) Then
-            cFirstControl = New List(Of Control)
-            For Each c In FindControlRecursive(cFirstControl, Me)
+            For Each c In FindControlRecursive(aVezerlok, Me)
                 If Not pg_sql.Strim(c.Tag, "") = "" Then
                     If IsNothing(aHun) Then
                         ReDim aHun(0)
@@ -1200,8 +1196,8 @@ L0:
                 End If
             Next
         End If
-        cFirstControl = New List(Of Control)
-        For Each c In FindControlRecursive(cFirstControl, Me)
+        aVezerlok = New List(Of Control)
+        For Each c In FindControlRecursive(aVezerlok, Me)
             If Not pg_sql.Strim(c.Tag, "") = "" Then
                 ' The stored pair is found by matching the control's Tag against the English
                 ' texts.
