@@ -135,7 +135,6 @@ Module ReportUtilities
 
     Public Sub SetWaitCursor(ByVal f As Form, ByVal lIgen As Boolean)
         f.UseWaitCursor = lIgen
-        f.UseWaitCursor = lIgen
         f.Cursor = IIf(lIgen, Cursors.WaitCursor, Cursors.Arrow)
         Cursor.Current = IIf(lIgen, Cursors.WaitCursor, Cursors.Arrow)
         Application.UseWaitCursor = lIgen
@@ -326,10 +325,10 @@ L0:
         Return False
     End Function
 
-    Public Function ConvertToRbg(ByVal HexColor As String) As Color
-        Dim r As String
-        Dim g As String
-        Dim b As String
+    Public Function ConvertToRgb(ByVal HexColor As String) As Color
+        Dim r As Integer
+        Dim g As Integer
+        Dim b As Integer
 
         HexColor = Replace(HexColor, "#", "")
 
