@@ -2,9 +2,7 @@ Module xml
     Public Function xDate(ByVal d As Object) As String
 
         If d.GetType.Name = "Date" Or d.GetType.Name = "DateTime" Then
-            Dim dte As DateTime
-            dte = CDate(d)
-            Return Format(dte, "yyyy-MM-dd")
+            Return Format(CDate(d), "yyyy-MM-dd")
         ElseIf d.GetType.Name = "String" Then
             Dim s As String = CStr(d)
             ' All separators become dots, so the checks below only have to look for a dot.
@@ -39,13 +37,13 @@ Module xml
         Dim xSzoveg As String = cSzoveg
         Dim cKarakter(4) As String
         cKarakter(0) = "&" : cKarakter(1) = Chr(34) : cKarakter(2) = "'" : cKarakter(3) = "<" : cKarakter(4) = ">"
-        Dim [cAll](4) As String
-        [cAll](0) = "&amp;" : [cAll](1) = "&quot;" : [cAll](2) = "&apos;" : [cAll](3) = "&lt;" : [cAll](4) = "&gt;"
+        Dim cEntitasok(4) As String
+        cEntitasok(0) = "&amp;" : cEntitasok(1) = "&quot;" : cEntitasok(2) = "&apos;" : cEntitasok(3) = "&lt;" : cEntitasok(4) = "&gt;"
         Dim i As Integer
         ' The ampersand is replaced first, so the ampersands of the entities added later are not
         ' escaped a second time.
         For i = 0 To UBound(cKarakter)
-            xSzoveg = Replace(xSzoveg, cKarakter(i), [cAll](i))
+            xSzoveg = Replace(xSzoveg, cKarakter(i), cEntitasok(i))
         Next
         Return xSzoveg
     End Function
