@@ -107,7 +107,6 @@ Public Class Form1
 
             '----------------------------------------------
             Folyamatban(Translate("XML fájl létrehozása"))
-            GroupBox1.Enabled = False
             ' Written without a byte order mark, as UTF-8 to match the declaration on the first
             ' line. An existing file is overwritten.
             sw = New StreamWriter(txt_XmlFileNeve.Text, False, New System.Text.UTF8Encoding(False))
@@ -1067,7 +1066,7 @@ L0:
     ''' SZ gives 3 for a NAV original number before checking for a corrected number (4). Everything
     ''' else, including every FILE invoice, is 1.
     ''' </summary>
-    Public Function SzlaTipus(ByVal nfej As Object) As Integer
+    Public Function SzlaTipus(ByVal nfej As Integer) As Integer
 
 
         Select Case aCommandLinesArgument(0)
@@ -1119,7 +1118,7 @@ L0:
     ''' A 7-character tax number returns an empty string, and a 25-character one returns its first
     ''' 20 characters.
     ''' </summary>
-    Public Function AdoszamElfogadott(cAdoszam As String)
+    Public Function AdoszamElfogadott(cAdoszam As String) As String
         If cAdoszam.Length < 8 Then
             Return ""
         Else
