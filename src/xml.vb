@@ -5,11 +5,12 @@ Module xml
             Return Format(CDate(d), "yyyy-MM-dd")
         ElseIf d.GetType.Name = "String" Then
             Dim s As String = CStr(d)
-            ' All separators become dots, so the checks below only have to look for a dot.
+            ' All separators become dots, so the checks below only have to look for a dot. Replace
+            ' gives Nothing for an empty text, so the lengths are read with Len.
             s = Replace(s, "/", ".")
             s = Replace(s, "-", ".")
             s = Replace(s, "\", ".")
-            If s.Length = 10 Or s.Length = 11 Then
+            If Len(s) = 10 Or Len(s) = 11 Then
 
                 ' A dot at position 5 means year first (yyyy.MM.dd); otherwise the text is read as
                 ' MM.dd.yyyy.
@@ -19,7 +20,7 @@ Module xml
                     Return Format(New Date(CInt(Mid(s, 7, 4)), CInt(Mid(s, 1, 2)), CInt(Mid(s, 4, 2))), "yyyy-MM-dd")
                 End If
 
-            ElseIf s.Length = 19 Then
+            ElseIf Len(s) = 19 Then
                 If Mid(s, 5, 1) = "." Then 'éééé.hh.nn
                     Return Format(New Date(CInt(Mid(s, 1, 4)), CInt(Mid(s, 6, 2)), CInt(Mid(s, 9, 2))), "yyyy-MM-dd")
                 Else

@@ -128,6 +128,7 @@ Public Class FileTests
         Assert.Equal("2024-01-31", xDate("2024.01.31 10:00:00"))
         Assert.Equal("2024-01-31", xDate("2024-01-31 10:00:00"))
         Assert.Equal("", xDate(DBNull.Value))
+        Assert.Equal("", xDate(""))
         Assert.Equal("&lt;a href=&quot;x&quot;&gt;Kis &amp; Nagy&apos;s&lt;/a&gt;", xStr("<a href=""x"">Kis & Nagy's</a>"))
         Dim oKultura As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
         Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("hu-HU")
